@@ -359,7 +359,7 @@ Module Module1
 
         ' Clean up.  
         NumtoEn = Trim(NumtoEn)
-        If Mid(NumtoEn, 1, 3) = "And" Then NumtoEn = Mid(NumtoEn, 4)
+        If Mid(NumtoEn, 1, 3) = "And" Then NumtoEn = Trim(Mid(NumtoEn, 4))
 
     End Function
 
@@ -371,7 +371,7 @@ Module Module1
 
         ' Convert the hundreds place.  
         If Mid(MyNumber, 1, 1) <> "0" Then
-            Result = GetDigit(Mid(MyNumber, 1, 1)) & " Hundred And "
+            Result = GetDigit(Mid(MyNumber, 1, 1)) & If(Mid(MyNumber, 2) = "00", " Hundred", " Hundred And ")
         Else
             Result = " And "
         End If
@@ -446,13 +446,15 @@ Module Module1
 
         Dim thread3 As Thread = New Thread(New ThreadStart(AddressOf mythreadrun))
 
-        thread1.Start("线程1")
-        thread2.Start("线程2")
-        thread3.Start("线程3")
+        Form1.Show()
+        thread1.Start()
+        thread2.Start()
+        thread3.Start()
 
         thread1.Join()
         thread2.Join()
         thread3.Join()
+        Application.Run(Form1)
     End Sub
 
     Public Sub mythreadrun()
