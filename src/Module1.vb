@@ -13,7 +13,7 @@ Module Module1
         ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Long
     Private Declare Function GetWindowsDirectory Lib "kernel32" Alias "GetWindowsDirectoryA" (ByVal lpBuffer As String, ByVal nSize As Long) As Long
     Private Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Long, ByVal lpFileName As String) As Long
-    Private Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Long
+    Private Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
     Public Function WriteOneString(ByVal section As String, ByVal key As String, ByVal value As String, ByVal filename As String) As Long
         Dim charResult As String
         charResult = New String(" ", 1000)
@@ -304,6 +304,7 @@ Module Module1
             objWebResponse = CType(objWebRequest.GetResponse, System.Net.HttpWebResponse)
 
             datst = TimeZoneInfo.ConvertTimeToUtc(objWebResponse.Headers("Date").ToString())
+            objWebResponse.Close()
 
             Getnettime = TimeZoneInfo.ConvertTimeBySystemTimeZoneId(datst, TimeZoneInfo.Utc.Id, "China Standard Time")
 
@@ -318,6 +319,7 @@ Module Module1
         Dim Temp As Object
         Dim DecimalPlace As Object
         Dim Count As Object
+        Dim Cents As String
 
         Dim Place(9) As String
         Place(2) = " Thousand "
@@ -333,7 +335,7 @@ Module Module1
 
         '' Convert cents and set MyNumber to dollar amount.  
         If DecimalPlace > 0 Then
-            Temp = GetTens(Left$(Mid(MyNumber, DecimalPlace + 1) _
+            Cents = GetTens(Left$(Mid(MyNumber, DecimalPlace + 1) _
                     & "00", 2))
             MyNumber = Trim$(Left$(MyNumber, DecimalPlace - 1))
         End If
@@ -356,6 +358,8 @@ Module Module1
 
             Count = Count + 1
         Loop
+
+        If Cents <> "" Then NumtoEn = Trim(NumtoEn) & " And " & Trim(Cents) & " Cents"
 
         ' Clean up.  
         NumtoEn = Trim(NumtoEn)
@@ -470,12 +474,13 @@ Module Module1
         ret = WaitForSingleObject(pHandle, -1)
 
         If ret = 0 Then
-            Form1.Button21.Focus()
+            Dim shown = Application.OpenForms.OfType(Of Form1)().First()
+            shown.BeginInvoke(Sub() shown.Button21.Focus())
         End If
 
     End Sub
     Public Declare Function WaitForSingleObject Lib _
-    "kernel32" (ByVal hHandle As Long, ByVal _
-    dwMilliseconds As Long) As Long
+    "kernel32" (ByVal hHandle As IntPtr, ByVal _
+    dwMilliseconds As Integer) As Integer
 
 End Module

@@ -28,6 +28,7 @@ Public Class ModuleTests
         Assert.Equal("One Hundred", NumtoEn("100"))
         Assert.Equal("One Thousand", NumtoEn("1000"))
         Assert.Equal("One Thousand Two Hundred And Thirty Four", NumtoEn("1234"))
+        Assert.Equal("Twelve And Thirty Four Cents", NumtoEn("12.34"))
     End Sub
 
     <Fact>

@@ -51,7 +51,7 @@ int64_t GetPrivateProfileStringA(const char *app, const char *key, const char *d
     return strlen(ret);
 }
 
-int64_t WritePrivateProfileStringA(const char *app, const char *key, const char *val, const char *file)
+int32_t WritePrivateProfileStringA(const char *app, const char *key, const char *val, const char *file)
 {
     char *text = NULL, *line, *next, buf[1024];
     size_t len = 0;
@@ -83,7 +83,7 @@ int64_t WritePrivateProfileStringA(const char *app, const char *key, const char 
 }
 
 /* The SpVoice stand-in speaks at once, so its completion event is always set. */
-int64_t WaitForSingleObject(int64_t handle, int64_t milliseconds)
+uint32_t WaitForSingleObject(intptr_t handle, uint32_t milliseconds)
 {
     return 0;
 }
