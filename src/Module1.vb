@@ -16,7 +16,6 @@ Module Module1
     Private Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
     Public Function WriteOneString(ByVal section As String, ByVal key As String, ByVal value As String, ByVal filename As String) As Long
         Dim charResult As String
-        charResult = New String(" ", 1000)
         charResult = value & vbNullChar
         Dim flag As Boolean = WritePrivateProfileString(section, key, charResult, filename)
         Return flag
@@ -24,9 +23,8 @@ Module Module1
     Public Function ReadOneString(ByVal section As String, ByVal key As String, ByVal Filename As String) As String
         Dim charResult As String
         charResult = New String(" ", 1000)
-        Dim returnL As Long
         Dim defaultStr As String = ""
-        returnL = GetPrivateProfileString(section, key, defaultStr, charResult, 1000, Filename)
+        GetPrivateProfileString(section, key, defaultStr, charResult, 1000, Filename)
         Dim returnPos As Integer
         returnPos = InStr(charResult, vbNullChar)
         Return Trim(Left(charResult, returnPos - 1))
@@ -37,8 +35,7 @@ Module Module1
         Dim random As Random = New Random()
         mynumber = ChrW(random.Next(48, 58))
         myletter = ChrW(random.Next(65, 91))
-        Dim noOrlet As Integer = 0
-        noOrlet = random.Next(0, 2)
+        Dim noOrlet As Integer = random.Next(0, 2)
         Dim result As String
         If noOrlet = 0 Then ''数字
             result = mynumber
@@ -59,7 +56,6 @@ Module Module1
         End If
 
         Dim myDES As New System.Security.Cryptography.DESCryptoServiceProvider()
-        Dim from_encrypt() As Byte = System.Text.Encoding.Default.GetBytes(SourceStr)
         myDES.Key = System.Text.Encoding.UTF8.GetBytes(myKey)
         myDES.IV = System.Text.Encoding.UTF8.GetBytes(myIV)
         '创建内存流
@@ -81,9 +77,6 @@ Module Module1
         If String.IsNullOrEmpty(SourceStr) Then
             Return SourceStr
         End If
-        If SourceStr = "" Then
-            Return SourceStr
-        End If
         If String.IsNullOrEmpty(myKey) Then
             myKey = "JMKey888"
         End If
@@ -102,8 +95,7 @@ Module Module1
         Dim Mstream As System.IO.MemoryStream = New System.IO.MemoryStream(buffer)
         Dim CStream As System.Security.Cryptography.CryptoStream = New System.Security.Cryptography.CryptoStream(Mstream, iDES.CreateDecryptor(), System.Security.Cryptography.CryptoStreamMode.Read)
         Dim SReader As System.IO.StreamReader = New System.IO.StreamReader(CStream)
-        DecryptDes = SReader.ReadToEnd
-        Return DecryptDes
+        Return SReader.ReadToEnd
     End Function
     Public Sub SettingButtonColor(ByVal sender As Color)
         Form1.Button1.BackColor = sender
@@ -222,7 +214,6 @@ Module Module1
         End Select
     End Sub
     Public Sub GeneraterSN()
-        Dim sn As String = ""
         Dim CpuId As String
         Dim compSys As String
         Dim LenCPu As Integer
@@ -465,9 +456,7 @@ Module Module1
 
         Dim pHandle As Long
 
-        Dim s As Integer
         Dim ret As Long
-        Dim strError As String
 
         pHandle = Vox.SpeakCompleteEvent
 
