@@ -214,6 +214,7 @@ Module Module1
         End Select
     End Sub
     Public Sub GeneraterSN()
+        Dim sn As String = ""
         Dim CpuId As String
         Dim compSys As String
         Dim LenCPu As Integer
